@@ -17,7 +17,7 @@ Public Class Settings
         Dim xmlRoot As XmlElement
 
         'Path is assumed to be same as application directory
-        mPath = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        mPath = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         mPath += "\BargainHunter.exe.config"
         If Not File.Exists(mPath) Then Throw New System.IO.FileNotFoundException(mPath + " could not be found")
         Dim xmlConfig As New XmlDocument
