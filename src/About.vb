@@ -26,5 +26,10 @@ Partial Public Class About
         SetLocation()
     End Sub
 
+    ' A tap anywhere on the screen closes it.
+    Private Sub About_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Click, Panel1.Click, PictureBox1.Click, PictureBox2.Click, PictureBox3.Click, Label1.Click, Label2.Click, Label3.Click
+        Me.Close()
+    End Sub
+
 
 End Class

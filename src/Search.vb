@@ -135,9 +135,11 @@ Public Class Search
             ' exactly 240 and do not scroll; four rows are 320 and do.
             If mbg.Height > Me.PictureBox1.Height Then
                 Me.VScrollBar1.SmallChange = 8
-                ' The scroll value is the top of the visible window in the bitmap. For
-                ' example, 5 rows make a 400-pixel bitmap, so Maximum is 400 - 240 = 160.
-                Me.VScrollBar1.Maximum = mbg.Height - Me.PictureBox1.Height
+                ' The scroll value is the top of the visible window in the bitmap, and goes
+                ' no higher than Maximum - LargeChange + 1. For example, 5 rows make a
+                ' 400-pixel bitmap, so Maximum is 400 - 240 + 80 - 1 = 239 and the last
+                ' value is 160.
+                Me.VScrollBar1.Maximum = mbg.Height - Me.PictureBox1.Height + ITEM_HEIGHT - 1
                 Me.VScrollBar1.LargeChange = ITEM_HEIGHT
                 Me.VScrollBar1.Visible = True
             Else

@@ -30,6 +30,14 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub ScrollBarReachesTheLastRow()
+        Dim form As Search = SearchFor("camera")
+        ' The highest value that the user can scroll to.
+        form.VScrollBar1.Value = form.VScrollBar1.Maximum - form.VScrollBar1.LargeChange + 1
+        Assert.Equal(5 * 80 - form.PictureBox1.Height, form.VScrollBar1.Value)
+    End Sub
+
+    <Fact>
     Public Sub TapOnARowOpensItsDetails()
         Dim form As Search = SearchFor("camera")
         Dim taps As Integer = 0
@@ -60,6 +68,13 @@ Public Class SearchTests
         detail.Show()
         Assert.Equal("No Images", detail.Label1.Text)
         Assert.Equal(0, detail.HScrollBar1.Maximum)
+    End Sub
+
+    <Fact>
+    Public Sub TapClosesAbout()
+        Dim form As Search = NewSearch("me@example.com")
+        Assert.False(WhileModal(Sub() form.MenuItem3.PerformClick(),
+                                Sub(about) Raise(CType(about, About).Panel1, "OnClick", EventArgs.Empty)))
     End Sub
 
 End Class
