@@ -12,7 +12,6 @@ Public MustInherit Class FormTests
     Implements IDisposable
 
     Private Shared ReadOnly Server As New SearchService.SearchServer(New Uri(Environment.GetEnvironmentVariable("http_proxy")).Port)
-    Protected Const PICTURE_URL As String = "http://search.example/ebay/pictures/wide.png"
 
     Shared Sub New()
         Server.Start()

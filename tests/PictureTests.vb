@@ -1,6 +1,8 @@
 Public Class PictureTests
     Inherits FormTests
 
+    Private Const PICTURE_URL As String = "http://search.example/ebay/pictures/wide.png"
+
     <Fact>
     Public Sub ListingPictureIsDownloadedAndScaled()
         Dim item As New eBayItem
