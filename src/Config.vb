@@ -22,13 +22,16 @@ Partial Public Class Config
     Private mds As DataSet
 
     Private ip As New Microsoft.WindowsCE.Forms.InputPanel
+    Private mLabelFont As New Font("Arial", 8, FontStyle.Bold)
     Private AppSettings As Settings
 
     Private Sub Config_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Cursor.Current = Cursors.WaitCursor
         Try
-            ' The site list is fetched from the web service on every load. If the call fails, the
-            ' text boxes are never filled either.
+            ' The site list is fetched from the web service on every load. The text boxes are
+            ' filled first, so they show the stored values even if the call fails.
+            TextBox1.Text = AppSettings.eMail
+            TextBox2.Text = AppSettings.RegKey
             Dim ws As New MyEbaySearch1.Service1
             mds = ws.GetSites
             ComboBox1.DataSource = mds.Tables(0)
@@ -37,8 +40,6 @@ Partial Public Class Config
             ' This must come after ValueMember, so the stored SiteID is matched against the SiteID
             ' column and not the display name.
             ComboBox1.SelectedValue = AppSettings.SiteID
-            TextBox1.Text = AppSettings.eMail
-            TextBox2.Text = AppSettings.RegKey
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, "Config")
         End Try
@@ -82,21 +83,22 @@ Partial Public Class Config
         Try
             ' These labels sit at the same heights as the controls (36, 68, 100), so moving a
             ' control means moving its label here.
-            e.Graphics.DrawString("eMail", New Font("Arial", 8, FontStyle.Bold), New SolidBrush(Color.White), 2, 36)
-            e.Graphics.DrawString("Site", New Font("Arial", 8, FontStyle.Bold), New SolidBrush(Color.White), 2, 68)
-            e.Graphics.DrawString("Reg Key", New Font("Arial", 8, FontStyle.Bold), New SolidBrush(Color.White), 2, 100)
+            e.Graphics.DrawString("eMail", mLabelFont, Brushes.White, 2, 36)
+            e.Graphics.DrawString("Site", mLabelFont, Brushes.White, 2, 68)
+            e.Graphics.DrawString("Reg Key", mLabelFont, Brushes.White, 2, 100)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation Or MsgBoxStyle.OKOnly, "CB178")
         End Try
     End Sub
 
     ''' <summary>
-    ''' Closing, however it happens, saves all three fields and then calls Update.
+    ''' Closing, however it happens, saves the fields and then calls Update. With no site
+    ''' selected, as when the site list could not be fetched, the stored SiteID stays.
     ''' </summary>
     Private Sub Config_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Try
             AppSettings.eMail = TextBox1.Text
-            AppSettings.SiteID = CStr(ComboBox1.SelectedValue)
+            If Not IsNothing(ComboBox1.SelectedValue) Then AppSettings.SiteID = CStr(ComboBox1.SelectedValue)
             AppSettings.RegKey = TextBox2.Text
             AppSettings.Update()
         Catch ex As Exception

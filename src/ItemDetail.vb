@@ -65,7 +65,7 @@ Public Class ItemDetail
          For i = 1 To Len(Value)
             ch = Mid(Value, i, 1)
             Select Case Asc(ch)
-               Case 32, 58, 44, 46, 59
+               Case 32
                   TempLen = G.MeasureString(TempResult & " " & TempStr & " ", Font).Width
                   If TempLen > WindowWidth Then
                      TempResult = TempResult + vbCrLf
@@ -173,7 +173,7 @@ EndTheFUnction:
       Try
 
 
-         e.Graphics.FillRectangle(New SolidBrush(Color.DarkBlue), 0, 0, PictureBox2.Width, PictureBox2.Height)
+         e.Graphics.FillRectangle(Brushes.DarkBlue, 0, 0, PictureBox2.Width, PictureBox2.Height)
          FmtText = FormatText(mdr("Title").ToString(), 202, f, e.Graphics)
          e.Graphics.DrawString(FmtText, f, sb, 12, 16)
          FmtText = FormatText(mdr("SubTitle").ToString(), 202, f, e.Graphics)

@@ -62,16 +62,18 @@ Public Class ItemImage
    End Property
    Private Sub GetImage()
       mImage = New System.Drawing.Bitmap(1, 1)
+      Dim httpResp As HttpWebResponse = Nothing
 
       Try
          Dim httpReq As HttpWebRequest = WebRequest.Create(mPath)
-         Dim httpResp As HttpWebResponse = httpReq.GetResponse()
+         httpResp = httpReq.GetResponse()
          Dim s As Stream = httpResp.GetResponseStream()
          mImage = New System.Drawing.Bitmap(s)
          s.Close()
          httpResp.Close()
          httpReq = Nothing
       Catch ex As Exception
+         If Not IsNothing(httpResp) Then httpResp.Close()
          mImage = New System.Drawing.Bitmap(1, 1)
       End Try
 

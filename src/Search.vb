@@ -119,6 +119,8 @@ Public Class Search
 
         Try
             iRows = ds.Tables(0).Rows.Count
+            ' The bitmap of the previous search is replaced below, so it is released here.
+            If Not IsNothing(mbg) Then mbg.Dispose()
             If iRows = 0 Then
                 ' An empty result still gets a full-view bitmap, so the redraw clears the old
                 ' rows and Paint has a 240x240 source.
@@ -188,11 +190,11 @@ Public Class Search
 
         Try
             g = Graphics.FromImage(Me.mbg)
-            g.FillRectangle(New SolidBrush(Color.DarkBlue), 0, 0, Me.mbg.Width, Me.mbg.Height)
+            g.FillRectangle(Brushes.DarkBlue, 0, 0, Me.mbg.Width, Me.mbg.Height)
 
             ' The selection is one-based, so subtract 1 to index mItems.
             If mSelectedItem > 0 Then
-                g.FillRectangle(New SolidBrush(Color.Blue), mItems.Item(mSelectedItem - 1).Rect)
+                g.FillRectangle(Brushes.Blue, mItems.Item(mSelectedItem - 1).Rect)
             End If
 
             For Each item In mItems
@@ -202,7 +204,7 @@ Public Class Search
                     ' same spot that the frame below outlines.
                     g.DrawImage(item.Image, item.Rect.X + 4, item.Rect.Y + 16)
                 Else
-                    g.FillRectangle(New SolidBrush(Color.Black), item.Rect.X + 4, item.Rect.Y + 16, 56, 48)
+                    g.FillRectangle(Brushes.Black, item.Rect.X + 4, item.Rect.Y + 16, 56, 48)
                 End If
 
                 'draw Title                    
@@ -281,9 +283,9 @@ Public Class Search
 
     End Sub
     ''' <summary>
-    ''' Word-wraps Value to WindowWidth by inserting CR LF. Spaces, commas, periods, colons and
-    ''' semicolons end a word and are replaced by one space. If an exception is caught, the
-    ''' function returns Nothing.
+    ''' Word-wraps Value to WindowWidth by inserting CR LF. Spaces end a word and are replaced by
+    ''' one space; punctuation stays with its word. If an exception is caught, the function
+    ''' returns Nothing.
     ''' </summary>
     Private Function FormatText(ByVal Value As String, ByVal WindowWidth As Single, ByVal Font As Font, ByVal G As Graphics) As String
 
@@ -306,7 +308,7 @@ Public Class Search
             For i = 1 To Len(Value)
                 c = Mid(Value, i, 1)
                 Select Case Asc(c)
-                    Case 32, 44, 46, 58, 59
+                    Case 32
                         ' Measure the current line plus the pending word; if it no longer
                         ' fits, finish the line and start the next one with that word.
                         If G.MeasureString(NewString1 & " " & NewString2 & " ", Font).Width > WindowWidth Then
@@ -470,8 +472,8 @@ Public Class Search
 
     Private Sub PictureBox2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox2.Paint
         ' Two nested one-pixel rectangles give the busy picture a two-pixel border.
-        e.Graphics.DrawRectangle(New Pen(Color.Black), 0, 0, PictureBox2.Width - 1, PictureBox2.Height - 1)
-        e.Graphics.DrawRectangle(New Pen(Color.Black), 1, 1, PictureBox2.Width - 3, PictureBox2.Height - 3)
+        e.Graphics.DrawRectangle(Pens.Black, 0, 0, PictureBox2.Width - 1, PictureBox2.Height - 1)
+        e.Graphics.DrawRectangle(Pens.Black, 1, 1, PictureBox2.Width - 3, PictureBox2.Height - 3)
 
     End Sub
 
@@ -488,6 +490,7 @@ Public Class Search
         Dim AboutForm As About
         AboutForm = New About
         AboutForm.ShowDialog()
+        AboutForm.Dispose()
 
     End Sub
 

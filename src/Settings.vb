@@ -96,7 +96,7 @@ Public Class Settings
                 .WriteRaw(mSettings.GetKey(i))
                 .WriteEndAttribute()
                 .WriteStartAttribute("value", String.Empty)
-                .WriteRaw(mSettings.Get(i))
+                .WriteString(mSettings.Get(i))
                 .WriteEndAttribute()
                 .WriteEndElement()
             Next

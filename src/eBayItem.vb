@@ -114,9 +114,10 @@ Public Class eBayItem
             strm.Close()
             resp.Close()
             req = Nothing
-            imgBM = Nothing
-            Graphic = Nothing
+            imgBM.Dispose()
+            Graphic.Dispose()
         Catch ex As Exception
+            If Not IsNothing(resp) Then resp.Close()
             ' A fresh blank bitmap replaces any partly drawn one.
             mImage = New Bitmap(width, height)
         End Try

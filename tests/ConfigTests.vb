@@ -11,13 +11,33 @@ Public Class ConfigTests
         Assert.Equal("KEY1", config.TextBox2.Text)
 
         config.ComboBox1.SelectedValue = "0"
-        config.TextBox1.Text = "you@example.com"
+        config.TextBox1.Text = "tom&jerry@example.com"
         config.TextBox2.Text = "KEY2"
         config.Close()
         Dim saved As New Settings
         Assert.Equal("0", saved.SiteID)
-        Assert.Equal("you@example.com", saved.eMail)
+        Assert.Equal("tom&jerry@example.com", saved.eMail)
         Assert.Equal("KEY2", saved.RegKey)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWhenOfflineKeepsTheSettings()
+        WriteSettings("0", "me@example.com", "KEY1")
+        Dim config As New Config(New Settings)
+        ' No web call gets through, so the site list can't be fetched.
+        Dim online As IWebProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:1")
+        Try
+            WhileModal(Sub() config.Show(), Sub(box) Assert.Equal("Config", box.Text))
+        Finally
+            WebRequest.DefaultWebProxy = online
+        End Try
+        Assert.Equal("me@example.com", config.TextBox1.Text)
+        config.Close()
+        Dim saved As New Settings
+        Assert.Equal("0", saved.SiteID)
+        Assert.Equal("me@example.com", saved.eMail)
+        Assert.Equal("KEY1", saved.RegKey)
     End Sub
 
     <Fact>

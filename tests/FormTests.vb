@@ -94,6 +94,13 @@ Public MustInherit Class FormTests
         Return CStr(box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
     End Function
 
+    ' The text that a form's FormatText lays out, given room for one line.
+    Protected Shared Function Wrapped(ByVal form As Form, ByVal text As String) As String
+        Using g As Graphics = form.CreateGraphics
+            Return CStr(form.GetType.GetMethod("FormatText", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, New Object() {text, 1000.0F, form.Font, g}))
+        End Using
+    End Function
+
     ' What a control shows, as the user sees it.
     Protected Shared Function Snapshot(ByVal target As Control) As Bitmap
         Dim picture As New Bitmap(target.Width, target.Height)

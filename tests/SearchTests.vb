@@ -22,6 +22,7 @@ Public Class SearchTests
         Dim shown As Bitmap = Snapshot(form.PictureBox1)
         Assert.Equal(Color.White.ToArgb, shown.GetPixel(30, 40).ToArgb)
         Assert.Equal(Color.Black.ToArgb, shown.GetPixel(30, 2 * 80 + 40).ToArgb)
+        Assert.Equal("Camera, boxed; 8.0MP: new", Wrapped(form, "Camera, boxed; 8.0MP: new"))
 
         form.TextBox1.Text = "no such thing"
         form.Button1.PerformClick()
@@ -54,6 +55,7 @@ Public Class SearchTests
                        ' The summary is painted in white from the listing that GetItem returned.
                        Dim summary As Bitmap = Snapshot(detail.PictureBox2)
                        Assert.True(Enumerable.Range(12, 200).Any(Function(x) summary.GetPixel(x, 22).ToArgb = Color.White.ToArgb))
+                       Assert.Equal("Hit Count: 1", Wrapped(detail, "Hit Count: 1"))
                        Assert.Contains("<b>8MP</b>", detail.WebBrowser1.DocumentText)
                        Assert.Equal("Image 1 of 2", detail.Label1.Text)
                        detail.HScrollBar1.Value = 1
