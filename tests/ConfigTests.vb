@@ -1,6 +1,14 @@
 Public Class ConfigTests
     Inherits FormTests
 
+    ' Reads the settings file back as the program does at its next start.
+    Private Shared Sub AssertSaved(ByVal SiteID As String, ByVal eMail As String, ByVal RegKey As String)
+        Dim saved As New Settings
+        Assert.Equal(SiteID, saved.SiteID)
+        Assert.Equal(eMail, saved.eMail)
+        Assert.Equal(RegKey, saved.RegKey)
+    End Sub
+
     <Fact>
     Public Sub ConfigurationShowsAndSavesTheSettings()
         Dim form As Search = NewSearch("me@example.com")
@@ -14,10 +22,7 @@ Public Class ConfigTests
         config.TextBox1.Text = "tom&jerry@example.com"
         config.TextBox2.Text = "KEY2"
         config.Close()
-        Dim saved As New Settings
-        Assert.Equal("0", saved.SiteID)
-        Assert.Equal("tom&jerry@example.com", saved.eMail)
-        Assert.Equal("KEY2", saved.RegKey)
+        AssertSaved("0", "tom&jerry@example.com", "KEY2")
     End Sub
 
     <Fact>
@@ -34,10 +39,7 @@ Public Class ConfigTests
         End Try
         Assert.Equal("me@example.com", config.TextBox1.Text)
         config.Close()
-        Dim saved As New Settings
-        Assert.Equal("0", saved.SiteID)
-        Assert.Equal("me@example.com", saved.eMail)
-        Assert.Equal("KEY1", saved.RegKey)
+        AssertSaved("0", "me@example.com", "KEY1")
     End Sub
 
     <Fact>
