@@ -12,8 +12,6 @@ Partial Public Class About
 
     End Sub
 
-    Private mds As DataSet
-
 
     Private Sub SetLocation()
         Dim rect As Rectangle = Screen.PrimaryScreen.WorkingArea

@@ -58,8 +58,6 @@ Public Class ItemDetail
    End Function
    Private Function FormatText(ByVal Value As String, ByVal WindowWidth As Single, ByVal Font As Font, ByVal G As Graphics) As String
       Dim TempResult As String, i As Integer, ch As String, TempStr As String, EndResult As String, TempResult2 As String
-      Dim LastCardID As Integer = 0
-      Dim NumCards As Integer = 0
       Dim TempLen As Single
       Try
          For i = 1 To Len(Value)

@@ -28,7 +28,6 @@ Public Class Search
     Private Const ITEM_HEIGHT As Integer = 80
     Private mbg As Bitmap
     Private ds As System.Data.DataSet
-    Private rs As String
     Private mItems As eBayItems
     Private mSelectedItem As Integer
 
@@ -85,7 +84,6 @@ Public Class Search
             ds = ws.SearchEBay(AppSettings.eMail, AppSettings.PPCCode, AppSettings.RegKey, Me.TextBox1.Text, AppSettings.SiteID)
 
             Dim iTabs As Integer = ds.Tables.Count
-            Dim iRows As Integer = 1
 
             Me.MenuItem1.Text = "Listing Items..."
             Me.Refresh()
