@@ -10,8 +10,8 @@ Public Class ItemDetail
    Dim mCurrentImage As Integer
    Dim mImages() As String
 
-   Dim f = New Font("Arial", 10, FontStyle.Bold)
-   Dim sb = New SolidBrush(Color.White)
+   Dim f As Font = New Font("Arial", 10, FontStyle.Bold)
+   Dim sb As SolidBrush = New SolidBrush(Color.White)
 
    Public Sub New()
       MyBase.New()

@@ -34,8 +34,8 @@ Public Class Search
     Private ip As InputPanel
     Private ws As MyEbaySearch1.Service1 = New MyEbaySearch1.Service1
 
-    Private f As Object = New Font("Ariel", 7, FontStyle.Bold)
-    Private p As Object = New Pen(Color.White)
+    Private f As Font = New Font("Ariel", 7, FontStyle.Bold)
+    Private p As Pen = New Pen(Color.White)
     Private b As SolidBrush = New SolidBrush(Color.White)
 
     'Application Settings
