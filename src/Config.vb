@@ -9,13 +9,13 @@ Partial Public Class Config
     ''' <summary>
     ''' The form edits this Settings object directly, and Closing writes the fields back into it.
     ''' </summary>
-    Public Sub New(ByVal p1 As Settings)
+    Public Sub New(ByVal AppSettings As Settings)
         MyBase.New()
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        AppSettings = p1
+        Me.AppSettings = AppSettings
 
     End Sub
 
