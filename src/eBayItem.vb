@@ -94,14 +94,14 @@ Public Class eBayItem
 
     Private Sub GetImage()
         ' mImage is always a 56x48 bitmap after this call, and it stays blank if anything fails.
-        mImage = New Bitmap(56, 48)
+        Const width As Int16 = 56
+        Const height As Int16 = 48
+        mImage = New Bitmap(width, height)
         Dim imgBM As Bitmap
         Dim Graphic As Graphics
         Dim req As HttpWebRequest
         Dim resp As HttpWebResponse
         Dim strm As System.IO.Stream
-        Const width As Int16 = 56
-        Const height As Int16 = 48
         Try
             req = CType(WebRequest.Create(mImageURL), HttpWebRequest)
             resp = CType(req.GetResponse, HttpWebResponse)
